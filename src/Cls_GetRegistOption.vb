@@ -1,0 +1,60 @@
+''' <summary>
+''' Maps option IDs to value names under the per-user RenveLin registry key. IDs are sparse (1, 2,
+''' 11-13, 21, 22, 51), so callers must use these exact numbers.
+''' </summary>
+Public Class Cls_GetRegistOption
+  Public Function Get_OptionItemIdToRegValName(intOpID As Integer) As String
+    On Error GoTo PROC_ERR
+
+    Dim strRegValName As String
+
+    strRegValName = ""
+    Select Case intOpID
+      Case 1
+        strRegValName = "opOrcaOperationType"
+      Case 2
+        strRegValName = "opOrcaPushUrl"
+      Case 11
+        strRegValName = "opOrcaCloudSslAuthMode"
+      Case 12
+        strRegValName = "opOrcaCloudSslCertFileName"
+      Case 13
+        strRegValName = "opOrcaCloudSslCertFilePasswd"
+      Case 21
+        strRegValName = "opBellatraSvrHostUrl"
+      Case 22
+        strRegValName = "opBellatraLoginComputerId"
+      Case 51
+        strRegValName = "opRecconectIntervalSec"
+    End Select
+    ' Any unlisted ID returns an empty name.
+    Get_OptionItemIdToRegValName = strRegValName
+    Exit Function
+PROC_ERR:
+  End Function
+  Public Function Get_OptionItemRegData(intOpID As Integer) As String
+    On Error GoTo PROC_ERR
+    Dim strKeyName As String
+    Dim strValName As String
+    Dim strData As Object
+    Dim strTmp As String
+
+    ' The path is under HKEY_CURRENT_USER, so each Windows user has separate settings.
+    strKeyName = "HKEY_CURRENT_USER\Software\RenveLin"
+    strValName = Get_OptionItemIdToRegValName(intOpID)
+
+    strTmp = ""
+    ' A missing value yields the default Nothing, which becomes "". Callers cannot tell an unset
+    ' option from one stored as an empty string.
+    strData = My.Computer.Registry.GetValue(strKeyName, strValName, Nothing)
+    If IsNothing(strData) = False Then
+      strTmp = CStr(strData)
+    Else
+      strTmp = ""
+    End If
+    Get_OptionItemRegData = strTmp
+    Exit Function
+' An error returns Nothing instead of raising an exception.
+PROC_ERR:
+  End Function
+End Class
