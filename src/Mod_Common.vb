@@ -146,8 +146,9 @@ Module Mod_Common
         startForm.Visible = False
         startForm.ShowDialog()
         ' ShowDialog blocks until the main form closes; Application.Run then runs a formless
-        ' message loop until Application.Exit or ExitThread.
-        Application.Run()
+        ' message loop until Application.Exit or ExitThread. Application.Exit has already disposed
+        ' the form and ended the program, so no loop is run then (Mono's would never end).
+        If Not startForm.IsDisposed Then Application.Run()
 
 SUB_EXIT:
         Exit Sub
