@@ -184,6 +184,8 @@ catch_err_exception:
     ''' StopAsync to finish.
     ''' </summary>
     Private Async Sub Frm_Main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Mono finalizes the tray icon even after Dispose; a visible one then blocks the exit.
+        NotifyIcon1.Visible = False
         Await clsOrcaPushClient.StopAsync()
     End Sub
 End Class

@@ -1,0 +1,38 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the program's log and options are module-wide, so tests run one at a time.
+''' </summary>
+Module TestHelpers
+
+    ''' <summary>
+    ''' Lets the window messages and the awaits posted to them run until the condition holds (10 s at most).
+    ''' </summary>
+    Public Function Wait_Until(blnCondition As Func(Of Boolean)) As Boolean
+        Dim datLimit = Now.AddSeconds(10)
+        Do Until blnCondition()
+            If Now > datLimit Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Indexes of the log entries of one method type, in order.
+    ''' </summary>
+    Public Function Find_Logs(intMethodType As Integer) As List(Of Long)
+        Dim lstIdx As New List(Of Long)
+        For lngIdx As Long = 0 To clsOrcaPusherLinkLogs.Get_LinkLogDataCount() - 1
+            If clsOrcaPusherLinkLogs.dtLog_LogMethodType(lngIdx) = intMethodType Then lstIdx.Add(lngIdx)
+        Next
+        Return lstIdx
+    End Function
+
+    Public Function Push_Patient(intPort As Integer, strId As String, strName As String) As String
+        Using wcClient As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+            Return wcClient.DownloadString("http://127.0.0.1:" & intPort & "/push?id=" & strId & "&name=" & Uri.EscapeDataString(strName))
+        End Using
+    End Function
+
+End Module
