@@ -45,8 +45,8 @@ Public Class PushLinkTests
         End Try
     End Sub
 
-    Private Function Start_Client(strPushUrl As String, strAhisUrl As String, intReconnectSec As Integer) As Cls_OrcaPushClient
-        Dim clsClient As New Cls_OrcaPushClient With {.pmOpOrcaType = 1, .pmOpOrcaPushUrl = strPushUrl, .pmOpReconnectIntervalSec = intReconnectSec}
+    Private Function Start_Client(strPushUrl As String, strAhisUrl As String, intReconnectSec As Integer, Optional intOrcaType As Integer = 1) As Cls_OrcaPushClient
+        Dim clsClient As New Cls_OrcaPushClient With {.pmOpOrcaType = intOrcaType, .pmOpOrcaPushUrl = strPushUrl, .pmOpReconnectIntervalSec = intReconnectSec}
         udtOnshiLinkOption.strBellatraSvrHostUrl = strAhisUrl
         udtOnshiLinkOption.strBellatraLoginComputerId = "7"
         clsOrcaPusherLinkLogs.Clear_LinkLogs()
@@ -97,6 +97,46 @@ Public Class PushLinkTests
         Finally
             clsClient.StopAsync()
             If svrStub IsNot Nothing Then svrStub.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NotificationWaitsWhileLinkIsStopped()
+        Dim svrStub As New StubServer(18915, ".")
+        Dim clsClient = Start_Client("ws://127.0.0.1:18915/ws", "http://127.0.0.1:18915/BELLATRA/", 30)
+        Try
+            Assert.True(Wait_Until(Function() Find_Logs(8).Count = 1))
+            renveLinLinkStopFlag = True
+            Push_Patient(18915, "00012", "山田 太郎")
+            Assert.True(Wait_Until(Function() Find_Logs(10).Count = 1))
+            Threading.Thread.Sleep(1500)
+            Assert.Empty(Find_Logs(15))
+
+            renveLinLinkStopFlag = False
+            Assert.True(Wait_Until(Function() Find_Logs(15).Count = 1 AndAlso clsOrcaPusherLinkLogs.dtLog_ApiMethodStatus(Find_Logs(15)(0)) = 2))
+        Finally
+            renveLinLinkStopFlag = False
+            clsClient.StopAsync()
+            svrStub.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CloudLinkWithCertificateOptionLoadsTheCertificateFile()
+        Dim svrStub As New StubServer(18916, ".")
+        Dim regKey = cnORCA_PUSHER_REGISTRY_KEY_NAME_MY_APP
+        My.Computer.Registry.SetValue(regKey, "opOrcaCloudSslAuthMode", "1")
+        My.Computer.Registry.SetValue(regKey, "opOrcaCloudSslCertFileName", "/nonexistent/client.p12")
+        My.Computer.Registry.SetValue(regKey, "opOrcaCloudSslCertFilePasswd", "secret")
+        Dim clsClient = Start_Client("ws://127.0.0.1:18916/ws", "http://127.0.0.1:18916/BELLATRA/", 0, 2)
+        Try
+            Assert.True(Wait_Until(Function() Find_Logs(3).Count = 1))
+            Assert.Contains("client.p12", clsOrcaPusherLinkLogs.dtLog_ErrMsgText(Find_Logs(3)(0)))
+            Assert.Empty(Find_Logs(2))
+        Finally
+            My.Computer.Registry.SetValue(regKey, "opOrcaCloudSslAuthMode", "0")
+            clsClient.StopAsync()
+            svrStub.Stop()
         End Try
     End Sub
 
