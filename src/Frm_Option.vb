@@ -238,6 +238,18 @@ Err_Renamed:
                     '構造体に値をセット
                     udtOnshiLinkOption.strOrcaPushUrl = strRegValue
 
+                Case 11
+                    '証明書ファイルを使用(1:使用, 0:未使用)
+                    strRegValue = IIf(Me.Chk_CloudSslAuthFlag.Checked, "1", "0")
+
+                Case 12
+                    '証明書ファイルパス
+                    strRegValue = Me.Txt_SslCertFile.Text
+
+                Case 13
+                    '証明書ファイルパスワード
+                    strRegValue = Me.Txt_SslCertFilePasswd.Text
+
                 Case 21
                     '本システムの接続先URL
                     strRegValue = Me.Txt_BellatraSvrHostUrl.Text
@@ -326,7 +338,7 @@ Err_Renamed:
         End If
 
         'サーバーURL(基本)末尾は「/BELLATRA/」でないとNG
-        If Microsoft.VisualBasic.Right(Me.Txt_BellatraSvrHostUrl.Text, 6) <> "/BELLATRA/" Then
+        If Microsoft.VisualBasic.Right(Me.Txt_BellatraSvrHostUrl.Text, 10) <> "/BELLATRA/" Then
             MsgBox("[AHISサーバーURL]の最後は必ず「/BELLATRA/」を設定する必要があります。", vbOKOnly + vbExclamation, "エラーメッセージ")
             Return False
         End If
@@ -368,6 +380,22 @@ Err_Renamed:
         Me.Txt_SslCertFile.Enabled = blnTgtStatus
         Me.Cmd_OpenFile_SslCertFile.Enabled = blnTgtStatus
         Me.Txt_SslCertFilePasswd.Enabled = blnTgtStatus
+
+        Exit Sub
+Err_Renamed:
+    End Sub
+
+    Private Sub Cmd_OpenFile_SslCertFile_Click(sender As Object, e As EventArgs) Handles Cmd_OpenFile_SslCertFile.Click
+        On Error GoTo Err_Renamed
+
+        Dim dlgOpenFile As New OpenFileDialog
+
+        '証明書ファイルを選択する
+        dlgOpenFile.Filter = "証明書ファイル (*.p12;*.pfx)|*.p12;*.pfx|すべてのファイル (*.*)|*.*"
+        If dlgOpenFile.ShowDialog(Me) = DialogResult.OK Then
+            Me.Txt_SslCertFile.Text = dlgOpenFile.FileName
+        End If
+        dlgOpenFile.Dispose()
 
         Exit Sub
 Err_Renamed:

@@ -29,6 +29,24 @@ Module TestHelpers
         Return lstIdx
     End Function
 
+    ''' <summary>
+    ''' Runs the action, answering each message box that it shows; returns their texts.
+    ''' </summary>
+    Public Function Answer_MessageBoxes(actShow As Action, Optional dlgAnswer As DialogResult = DialogResult.OK) As List(Of String)
+        Dim lstTexts As New List(Of String)
+        Using tmrAnswer As New Timer With {.Interval = 100}
+            AddHandler tmrAnswer.Tick, Sub()
+                                           For Each frmBox In Application.OpenForms.Cast(Of Form).Where(Function(frmOpen) frmOpen.GetType().Name = "MessageBoxForm").ToList()
+                                               lstTexts.Add(CStr(frmBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmBox)))
+                                               frmBox.DialogResult = dlgAnswer
+                                           Next
+                                       End Sub
+            tmrAnswer.Start()
+            actShow()
+        End Using
+        Return lstTexts
+    End Function
+
     Public Function Push_Patient(intPort As Integer, strId As String, strName As String) As String
         Using wcClient As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
             Return wcClient.DownloadString("http://127.0.0.1:" & intPort & "/push?id=" & strId & "&name=" & Uri.EscapeDataString(strName))
