@@ -14,7 +14,7 @@ dotnet build stubs/RenveLinPatchUpdate/RenveLinPatchUpdate.vbproj -nologo -v q -
 sed -i "s#https://updates.example/download/orcapusher/#http://127.0.0.1:$port/download/orcapusher/#" "$run/app/RenveLin.exe.config"
 # renveLinAppPath C:\Quarirel\RenveLin\ is, with MONO_IOMAP=all, this folder below the working directory.
 mkdir -p "$run/app/C:/Quarirel/RenveLin"
-cp "$run/patch/RenveLinPatchUpdate.exe" "$run/app/C:/Quarirel/RenveLin/"
+install -m 755 "$run/patch/RenveLinPatchUpdate.exe" "$run/app/C:/Quarirel/RenveLin/"
 
 pids=()
 trap 'kill "${pids[@]}" 2>/dev/null || true' EXIT

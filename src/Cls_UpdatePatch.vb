@@ -4,7 +4,7 @@ Imports System.IO
 Public Class Cls_UpdatePatch
 
     '定数定義
-    Private Const cnORCA_PUSHER_SUPPORT_DOWNLOADS_FOLDER_URL As String = "https://updates.example/download/orcapusher/"   'ダウンロードフォルダのURL
+    Private ReadOnly cnORCA_PUSHER_SUPPORT_DOWNLOADS_FOLDER_URL As String = System.Configuration.ConfigurationManager.AppSettings("OrcaPusherSupportDownloadsFolderUrl")   'ダウンロードフォルダのURL(App.config)
     Private Const cnORCA_PUSHER_UPDATE_PATCH_INF_TXT_FILE_NAME As String = "ahorcapsuheruppatch.txt"                    '更新用パッチ定義ファイル名(txt)
     Private Const cnORCA_PUSHER_UPDATE_PATCH_ZIP_FILE_NAME As String = "ahorcapsuheruppatch.zip"                        '更新用パッチファイル圧縮ファイル(zip)
     Private Const cnORCA_PUSHER_PATCH_UPDATE_EXE As String = "RenveLinPatchUpdate.exe"                            'パッチ適用実行ファイル(exe)
@@ -189,7 +189,7 @@ ErrorHandler:
                 rstrFileColValue(intKC) = RTrim(LTrim(strWord))
                 intColNow = intHp + 1
             Else
-                intWp = Len(strRow) - intColNow
+                intWp = Len(strRow) - intColNow + 1
 
                 If (intWp < 1) Then
                     rstrFileColValue(intKC) = ""

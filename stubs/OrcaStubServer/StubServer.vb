@@ -42,7 +42,11 @@ Partial Public Class StubServer
             Dim nsStream = tcClient.GetStream()
             Dim strLines = Read_Head(nsStream).Split({vbCrLf}, StringSplitOptions.None)
             Dim uriTarget As New Uri(New Uri("http://127.0.0.1/"), strLines(0).Split(" "c)(1))
-            Dim nvcQuery = Web.HttpUtility.ParseQueryString(uriTarget.Query)
+            Dim nvcQuery As New Specialized.NameValueCollection
+            For Each strPair In uriTarget.Query.TrimStart("?"c).Split({"&"c}, StringSplitOptions.RemoveEmptyEntries)
+                Dim strKv = strPair.Split({"="c}, 2)
+                nvcQuery(strKv(0)) = Uri.UnescapeDataString(strKv.Last().Replace("+", " "))
+            Next
             Dim strWsKey = (From strLine In strLines
                             Where strLine.StartsWith("Sec-WebSocket-Key:", StringComparison.OrdinalIgnoreCase)
                             Select strLine.Substring(18).Trim()).FirstOrDefault()
