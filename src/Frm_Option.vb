@@ -391,7 +391,6 @@ Err_Renamed:
         Dim dlgOpenFile As New OpenFileDialog
 
         '証明書ファイルを選択する
-        dlgOpenFile.Filter = "証明書ファイル (*.p12;*.pfx)|*.p12;*.pfx|すべてのファイル (*.*)|*.*"
         If dlgOpenFile.ShowDialog(Me) = DialogResult.OK Then
             Me.Txt_SslCertFile.Text = dlgOpenFile.FileName
         End If

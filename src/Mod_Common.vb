@@ -146,8 +146,8 @@ Module Mod_Common
         startForm.Visible = False
         startForm.ShowDialog()
         ' ShowDialog blocks until the main form closes; Application.Run then runs a formless
-        ' message loop until Application.Exit or ExitThread. Application.Exit has already disposed
-        ' the form and ended the program, so no loop is run then (Mono's would never end).
+        ' message loop until Application.Exit or ExitThread. When Application.Exit closed the form,
+        ' it is disposed and no loop is run: under Mono that loop would never end.
         If Not startForm.IsDisposed Then Application.Run()
 
 SUB_EXIT:

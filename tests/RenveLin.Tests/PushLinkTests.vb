@@ -1,5 +1,3 @@
-Imports OrcaStubServer
-
 Public Class PushLinkTests
 
     <Fact>

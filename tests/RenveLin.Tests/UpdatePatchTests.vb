@@ -1,5 +1,3 @@
-Imports OrcaStubServer
-
 Public Class UpdatePatchTests
 
     Private Const cnPORT As Integer = 18921     ' App.config points the download folder here
