@@ -91,6 +91,7 @@ Public Class Cls_OrcaPushClient
         Dim strMessage As String
         Dim jsnMessage As JObject
         Dim jsnData As JToken
+        Dim strPaId As String
 
         Using wsSocket As New ClientWebSocket
             'クラウド接続で証明書ファイルを使用する場合
@@ -116,8 +117,9 @@ Public Class Cls_OrcaPushClient
                         Write_Log(enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algSUBSCRIBED)
                     Case "event"
                         jsnData = jsnMessage("data")
-                        Write_Log(enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algEVENT_RECIEVE, "", enORCA_PUSH_EVENT_TYPE.opetPATIENT_INFOMATION, CStr(jsnData("body")("Patient_ID")))
-                        Await Notify_BellatraServer(CStr(jsnData("id")), CStr(jsnData("body")("Patient_ID")), CStr(jsnData("time")))
+                        strPaId = CStr(jsnData("body")("Patient_ID"))
+                        Write_Log(enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algEVENT_RECIEVE, "", enORCA_PUSH_EVENT_TYPE.opetPATIENT_INFOMATION, strPaId)
+                        Await Notify_BellatraServer(CStr(jsnData("id")), strPaId, CStr(jsnData("time")))
                 End Select
             Loop
         End Using
