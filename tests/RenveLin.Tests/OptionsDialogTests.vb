@@ -1,3 +1,4 @@
+<Collection("Options")>
 Public Class OptionsDialogTests
 
     Private Const cnREG_KEY As String = "HKEY_CURRENT_USER\Software\RenveLin"

@@ -1,3 +1,4 @@
+<Collection("Options")>
 Public Class PushLinkTests
 
     <Fact>

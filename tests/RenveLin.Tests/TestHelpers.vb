@@ -54,3 +54,38 @@ Module TestHelpers
     End Function
 
 End Module
+
+''' <summary>
+''' Leaves HKEY_CURRENT_USER\Software\RenveLin as the tests found it: its values are taken before the first
+''' test that writes options and put back when those tests are done; a key that was absent is removed.
+''' </summary>
+Public Class RegistryOptionsFixture
+    Implements IDisposable
+
+    Private Const cnSUB_KEY As String = "Software\RenveLin"
+    Private ReadOnly lstValues As List(Of Tuple(Of String, Object, Microsoft.Win32.RegistryValueKind))
+
+    Public Sub New()
+        Using regKey = My.Computer.Registry.CurrentUser.OpenSubKey(cnSUB_KEY)
+            If regKey Is Nothing Then Return
+            lstValues = regKey.GetValueNames().Select(Function(strName) Tuple.Create(strName, regKey.GetValue(strName, Nothing, Microsoft.Win32.RegistryValueOptions.DoNotExpandEnvironmentNames), regKey.GetValueKind(strName))).ToList()
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        My.Computer.Registry.CurrentUser.DeleteSubKeyTree(cnSUB_KEY, False)
+        If lstValues Is Nothing Then Return
+        Using regKey = My.Computer.Registry.CurrentUser.CreateSubKey(cnSUB_KEY)
+            For Each tplValue In lstValues
+                regKey.SetValue(tplValue.Item1, tplValue.Item2, tplValue.Item3)
+            Next
+            regKey.Flush()
+        End Using
+    End Sub
+
+End Class
+
+<CollectionDefinition("Options")>
+Public Class OptionsCollection
+    Implements ICollectionFixture(Of RegistryOptionsFixture)
+End Class

@@ -1,3 +1,4 @@
+<Collection("Options")>
 Public Class UpdatePatchTests
 
     Private Const cnPORT As Integer = 18921     ' App.config points the download folder here
