@@ -315,7 +315,7 @@ ErrorHandler:
 
         For LintLogDtNow = 0 To LlngLogDtCnt - 1
 
-            If LintLogDtNow > cnLLS_STATUS_LIST_LOGS_MAX_DATA_COUNT Then
+            If LintLogDtNow >= cnLLS_STATUS_LIST_LOGS_MAX_DATA_COUNT Then
                 Exit For
             End If
 

@@ -357,7 +357,7 @@ Err_Renamed:
         End If
 
         ' CInt rounds before comparing, so "9.6" becomes 10 and passes. A numeric value too large
-        ' for Integer makes CInt fail, and the function then returns False with no message.
+        ' for Integer makes CInt fail, and the function then shows the error and returns False.
         If CInt(Me.Txt_ReconnectIntervalSec.Text) < 10 Then
             MsgBox("[再接続までの間隔]に10秒以下の数値は設定できません", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "エラーメッセージ")
             Return False
@@ -367,7 +367,7 @@ Err_Renamed:
 
         Exit Function
 Err_Renamed:
-
+        ShowMsg_OnError(Err.Number, Err.Description, "Check_InputData")
     End Function
 
     Private Sub ChkedOnOff_CloudSslAuth()
