@@ -4,38 +4,38 @@ Public Class Frm_Option
     Private Sub Frm_Option_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' An error during load shows a message, and the form still opens with whatever values were
         ' set so far.
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Init_ComboBox()
         LoadRegData_Option()
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
         ShowMsg_OnError(Err.Number, Err.Description, "Frm_Option_Load")
     End Sub
 
     Private Sub Cmd_Cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Cancel.Click
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Me.Close()
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
     Private Sub Init_ComboBox()
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         '運用形態コンボを初期化
         AddCmb_OrcaOperationType()
 
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
     Private Sub AddCmb_OrcaOperationType()
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Dim intIdxL As Integer
         Dim intCntAdd As Integer
@@ -105,11 +105,11 @@ Err_Renamed:
         End With
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
     Private Sub LoadRegData_Option()
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Dim strGetValue As String
         Dim intIdxL As Integer
@@ -203,12 +203,12 @@ Err_Renamed:
         Next
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
         ShowMsg_OnError(Err.Number, Err.Description, "LoadRegData_Option")
     End Sub
 
     Private Sub SaveRegData_Option()
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Dim regTgtPath As String
         Dim strRegName As String
@@ -300,12 +300,12 @@ Err_Renamed:
         Next
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
         ShowMsg_OnError(Err.Number, Err.Description, "SaveRegData_Option")
     End Sub
 
     Private Sub Cmd_Ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Ok.Click
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         ' Settings are written only after every check passes. Any error during the checks counts
         ' as failure.
@@ -323,12 +323,12 @@ Err_Renamed:
         End If
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
 
     Private Function Check_InputData() As Boolean
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
 
         'サーバーURL(基本)が必須
@@ -366,12 +366,12 @@ Err_Renamed:
         Return True
 
         Exit Function
-Err_Renamed:
+ErrorHandler:
         ShowMsg_OnError(Err.Number, Err.Description, "Check_InputData")
     End Function
 
     Private Sub ChkedOnOff_CloudSslAuth()
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Dim blnTgtStatus As Boolean
 
@@ -382,11 +382,11 @@ Err_Renamed:
         Me.Txt_SslCertFilePasswd.Enabled = blnTgtStatus
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
     Private Sub Cmd_OpenFile_SslCertFile_Click(sender As Object, e As EventArgs) Handles Cmd_OpenFile_SslCertFile.Click
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         Dim dlgOpenFile As New OpenFileDialog
 
@@ -397,16 +397,16 @@ Err_Renamed:
         dlgOpenFile.Dispose()
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
     Private Sub Chk_CloudSslAuthFlag_Click(sender As Object, e As EventArgs) Handles Chk_CloudSslAuthFlag.Click
-        On Error GoTo Err_Renamed
+        On Error GoTo ErrorHandler
 
         ChkedOnOff_CloudSslAuth()
 
         Exit Sub
-Err_Renamed:
+ErrorHandler:
     End Sub
 
 
