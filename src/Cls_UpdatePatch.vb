@@ -80,7 +80,7 @@ Public Class Cls_UpdatePatch
         '“.”を取り除き数値と数値を比較する
         With clsFuncChar
             strCheckOrcaVerNo = .Change_CharToChar(updpPatchVerNo, ".", "")
-            strValidOrcaVerNo = .Change_CharToChar("1.00.01", ".", "")
+            strValidOrcaVerNo = .Change_CharToChar(cnORCA_PUSHER_SYSTEM_VER_NO, ".", "")
         End With
         If (CLng(strCheckOrcaVerNo) > CLng(strValidOrcaVerNo)) Then
             '更新パッチ許可有効ORCAバージョンより大きければ
@@ -220,10 +220,7 @@ ErrorHandler:
     'テキストファイルの内容を取得する関数
     Private Function OpenFile_TextFile(ByVal strTxtFileName As String) As Long
         Dim lngRowMax As Long = 0
-        Dim dout As String = ""
-
-        Dim dna As String = strTxtFileName
-        Dim duniTEXT As System.Text.Encoding = System.Text.Encoding.UTF8
+        Dim strRowData As String = ""
 
         ReDim rstrImpFileRowData(99)
 
@@ -231,17 +228,17 @@ ErrorHandler:
         Try
 
 
-            Using sre As New System.IO.StreamReader(dna, duniTEXT)
+            Using srTextFile As New System.IO.StreamReader(strTxtFileName, System.Text.Encoding.UTF8)
 
                 '1行目読み込み
-                dout = sre.ReadLine()
+                strRowData = srTextFile.ReadLine()
 
                 'データがNothingになるまで繰り返し
-                Do Until dout Is Nothing
-                    rstrImpFileRowData(lngRowMax) = CStr(dout)
+                Do Until strRowData Is Nothing
+                    rstrImpFileRowData(lngRowMax) = strRowData
                     lngRowMax = lngRowMax + 1
                     '次の行読み込み
-                    dout = sre.ReadLine()
+                    strRowData = srTextFile.ReadLine()
                 Loop
 
             End Using
