@@ -10,21 +10,21 @@ Public Class Cls_GetRegistOption
 
     strRegValName = ""
     Select Case intOpID
-      Case 1
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_OPERATION_TYPE
         strRegValName = "opOrcaOperationType"
-      Case 2
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_PUSH_URL
         strRegValName = "opOrcaPushUrl"
-      Case 11
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_MODE
         strRegValName = "opOrcaCloudSslAuthMode"
-      Case 12
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_CERT_FILE_NAME
         strRegValName = "opOrcaCloudSslCertFileName"
-      Case 13
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_CERT_FILE_PASSWD
         strRegValName = "opOrcaCloudSslCertFilePasswd"
-      Case 21
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_SVR_HOST_URL
         strRegValName = "opBellatraSvrHostUrl"
-      Case 22
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_LOGIN_COMPUTER_ID
         strRegValName = "opBellatraLoginComputerId"
-      Case 51
+      Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiOP_RECONNECT_INTERVAL_SEC
         strRegValName = "opRecconectIntervalSec"
     End Select
     ' Any unlisted ID returns an empty name.
@@ -40,7 +40,7 @@ PROC_ERR:
     Dim strTmp As String
 
     ' The path is under HKEY_CURRENT_USER, so each Windows user has separate settings.
-    strKeyName = "HKEY_CURRENT_USER\Software\RenveLin"
+    strKeyName = cnORCA_PUSHER_REGISTRY_KEY_NAME_MY_APP
     strValName = Get_OptionItemIdToRegValName(intOpID)
 
     strTmp = ""

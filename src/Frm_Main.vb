@@ -52,21 +52,21 @@ catch_err_exception:
         End With
 
         ' Only items 1, 2, 21, 22 and 51 are used; every other item number is read and ignored.
-        For i = 1 To 99
+        For i = 1 To enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiMAX_INDEX
             strWork = clsGetRegOption.Get_OptionItemRegData(i)
 
             Select Case i
-                Case 1                  ' ORCAの操作タイプ番号
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_OPERATION_TYPE  ' ORCAの操作タイプ番号
                     If IsNumeric(strWork) Then
                         udtOnshiLinkOption.intOrcaOperationType = CInt(strWork)
                     End If
-                Case 2                      ' ORCAプッシュ通信URL
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_PUSH_URL  ' ORCAプッシュ通信URL
                     udtOnshiLinkOption.strOrcaPushUrl = strWork
-                Case 21                     ' 歯科支援システムサーバーのホスト名
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_SVR_HOST_URL  ' 歯科支援システムサーバーのホスト名
                     udtOnshiLinkOption.strBellatraSvrHostUrl = strWork
-                Case 22                     ' 歯科支援システムへログインするユーザーのコンピュータID
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_LOGIN_COMPUTER_ID  ' 歯科支援システムへログインするユーザーのコンピュータID
                     udtOnshiLinkOption.strBellatraLoginComputerId = strWork
-                Case 51                     ' プッシュ通信の再接続間隔(秒)
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiOP_RECONNECT_INTERVAL_SEC  ' プッシュ通信の再接続間隔(秒)
                     If IsNumeric(strWork) Then
                         udtOnshiLinkOption.intOpReconnectIntervalSec = CInt(strWork)
                     End If

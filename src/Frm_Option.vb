@@ -119,7 +119,7 @@ ErrorHandler:
         Me.Txt_ReconnectIntervalSec.Text = "30"
 
         '各項目の読み込み
-        For intIdxL = 1 To 99 Step 1
+        For intIdxL = 1 To enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiMAX_INDEX Step 1
 
             '値を取得
             strGetValue = clsGetRegOption.Get_OptionItemRegData(intIdxL)
@@ -127,7 +127,7 @@ ErrorHandler:
             'フォームにロード
             Select Case intIdxL
 
-                Case 1
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_OPERATION_TYPE
                     '運用形態
 
                     If IsNumeric(strGetValue) = True Then
@@ -137,11 +137,11 @@ ErrorHandler:
                         Me.Cmb_OrcaOperationType.SelectedIndex = CInt(strGetValue)
                     End If
 
-                Case 2
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_PUSH_URL
                     '連携サーバーURL
                     Me.Txt_OrcaPushUrl.Text = strGetValue
 
-                Case 21
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_SVR_HOST_URL
 
                     If strGetValue = "" Then
                         strGetValue = "https://"
@@ -151,14 +151,14 @@ ErrorHandler:
                     Me.Txt_BellatraSvrHostUrl.Text = strGetValue
 
 
-                Case 22
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_LOGIN_COMPUTER_ID
 
                     '本システムのログインに使用する端末ID
                     Me.Txt_BellatraLoginComputerId.Text = strGetValue
 
                 ' The loop runs upward, so this case sets the checkbox before cases 12 and 13 read
                 ' it. Reordering the ids would stop the path and password from loading.
-                Case 11
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_MODE
 
                     If IsNumeric(strGetValue) = True Then
 
@@ -178,14 +178,14 @@ ErrorHandler:
                     ' applied here.
                     ChkedOnOff_CloudSslAuth()
 
-                Case 12
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_CERT_FILE_NAME
 
                     '証明書ファイルパス
                     If Me.Chk_CloudSslAuthFlag.Checked = True Then
                         Me.Txt_SslCertFile.Text = strGetValue
                     End If
 
-                Case 13
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_CERT_FILE_PASSWD
 
                     '証明書ファイルパスワード
                     If Me.Chk_CloudSslAuthFlag.Checked = True Then
@@ -193,7 +193,7 @@ ErrorHandler:
                     End If
 
 
-                Case 51
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiOP_RECONNECT_INTERVAL_SEC
                     If IsNumeric(strGetValue) = True Then
                         Me.Txt_ReconnectIntervalSec.Text = strGetValue
                     End If
@@ -216,41 +216,41 @@ ErrorHandler:
         Dim intIdxL As Integer
 
         'レジストリパス設定
-        regTgtPath = "HKEY_CURRENT_USER\Software\RenveLin"
+        regTgtPath = cnORCA_PUSHER_REGISTRY_KEY_NAME_MY_APP
 
         '各項目の読み込み
-        For intIdxL = 1 To 99 Step 1
+        For intIdxL = 1 To enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiMAX_INDEX Step 1
 
             'フォームから値を取得
             Select Case intIdxL
 
-                Case 1
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_OPERATION_TYPE
                     '運用形態
                     strRegValue = CType(Me.Cmb_OrcaOperationType.SelectedValue, String)
 
                     '構造体に値をセット
                     udtOnshiLinkOption.intOrcaOperationType = CInt(strRegValue)
 
-                Case 2
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_PUSH_URL
                     '連携サーバーURL
                     strRegValue = Me.Txt_OrcaPushUrl.Text
 
                     '構造体に値をセット
                     udtOnshiLinkOption.strOrcaPushUrl = strRegValue
 
-                Case 11
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_MODE
                     '証明書ファイルを使用(1:使用, 0:未使用)
                     strRegValue = IIf(Me.Chk_CloudSslAuthFlag.Checked, "1", "0")
 
-                Case 12
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_CERT_FILE_NAME
                     '証明書ファイルパス
                     strRegValue = Me.Txt_SslCertFile.Text
 
-                Case 13
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiORCA_CLOUD_SSL_AUTH_CERT_FILE_PASSWD
                     '証明書ファイルパスワード
                     strRegValue = Me.Txt_SslCertFilePasswd.Text
 
-                Case 21
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_SVR_HOST_URL
                     '本システムの接続先URL
                     strRegValue = Me.Txt_BellatraSvrHostUrl.Text
 
@@ -258,7 +258,7 @@ ErrorHandler:
                     udtOnshiLinkOption.strBellatraSvrHostUrl = strRegValue
 
 
-                Case 22
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiBELLATRA_LOGIN_COMPUTER_ID
                     '本システムのログインに使用する端末ID
                     strRegValue = Me.Txt_BellatraLoginComputerId.Text
 
@@ -266,7 +266,7 @@ ErrorHandler:
                     udtOnshiLinkOption.strBellatraLoginComputerId = strRegValue
 
 
-                Case 51
+                Case enORCA_PUSHER_LINK_OPTION_ITEM_ID.oiiOP_RECONNECT_INTERVAL_SEC
                     '数値でない場合はスキップ
                     If IsNumeric(Me.Txt_ReconnectIntervalSec.Text) = False Then Continue For
 
