@@ -49,7 +49,7 @@ Public Class Cls_LinkLogs
 
     ' ReDim without Preserve discards every existing entry and resets all fields to their
     ' defaults.
-    ReDim udtLnlLinkLogData(99999)
+    ReDim udtLnlLinkLogData(cnLINK_LOGS_DATA_MAX_COUNT)
 
     Exit Sub
 PROC_ERR:
@@ -64,7 +64,7 @@ PROC_ERR:
     Dim lngNewIdx As Long
 
     lngNewIdx = 0
-    For lngCnt = 0 To 99999
+    For lngCnt = 0 To cnLINK_LOGS_DATA_MAX_COUNT
       ' A new entry must get a non-zero type. Otherwise the next call returns the same index
       ' again.
       If udtLnlLinkLogData(lngCnt).intLogMethodType = 0 Then
@@ -85,7 +85,7 @@ PROC_ERR:
     Dim lngNewIdx As Long
 
     lngNewIdx = 0
-    For lngCnt = 0 To 99999
+    For lngCnt = 0 To cnLINK_LOGS_DATA_MAX_COUNT
       If udtLnlLinkLogData(lngCnt).intLogMethodType = 0 Then
         Exit For
       End If
@@ -102,23 +102,23 @@ PROC_ERR:
     strTypeName = ""
     ' Types 5, 6, 9, 11-14 and any other unlisted value return "".
     Select Case intMethodType
-      Case 1
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algPUSHER_START
         strTypeName = "Pusher起動"
-      Case 2
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algPUSHER_CONNECT
         strTypeName = "Pusher接続"
-      Case 3
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algPUSHER_DISCONNECT
         strTypeName = "Pusher切断"
-      Case 4
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algPUSHER_STOP
         strTypeName = "Pusher停止"
-      Case 7
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algSUBSCRIBE_REQUEST
         strTypeName = "購買依頼"
-      Case 8
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algSUBSCRIBED
         strTypeName = "購買済み"
-      Case 10
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algEVENT_RECIEVE
         strTypeName = "ORCAイベント受信"
-      Case 15
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algREQUEST_API
         strTypeName = "サーバー通知"
-      Case 99
+      Case enORCA_PUSHER_LINK_LOG_METHOD_TYPE.algETC
         strTypeName = "その他"
     End Select
     Get_LogMethodTypeToTypeName = strTypeName
@@ -298,13 +298,13 @@ PROC_ERR:
 
     strTmp = ""
     Select Case intStatusCode
-      Case 0
+      Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.mscWAIT
         strTmp = "処理待ち"
-      Case 1
+      Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscRESPONSE
         strTmp = "応答中"
-      Case 2
+      Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscSUCCESS
         strTmp = "処理済み"
-      Case 9
+      Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscERROR
         strTmp = "エラー"
     End Select
     Get_ApiMethodStatusCodeToName = strTmp
@@ -323,7 +323,7 @@ PROC_ERR:
 
     lngNewIdx = -1
     strCmpUid = ""
-    For lngCnt = 0 To 99999
+    For lngCnt = 0 To cnLINK_LOGS_DATA_MAX_COUNT
       With udtLnlLinkLogData(lngCnt)
         If .intLogMethodType = 0 Then
           Exit For
@@ -345,9 +345,9 @@ PROC_ERR:
 
     strTmp = ""
     Select Case intPmEventType
-      Case 1
+      Case enORCA_PUSH_EVENT_TYPE.opetPATIENT_INFOMATION
         strTmp = "患者登録"
-      Case 2
+      Case enORCA_PUSH_EVENT_TYPE.opetPATIENT_ACCOUNT
         strTmp = "診療行為"
     End Select
     Get_EventTypeToTypeName = strTmp

@@ -236,7 +236,7 @@ ErrorHandler:
 
         Dim LstrReNo As String = ""
 
-        Dim LarrtpLogStatusData(99999) As tpLOG_STATUS_DATA
+        Dim LarrtpLogStatusData(cnLINK_LOGS_DATA_MAX_COUNT) As tpLOG_STATUS_DATA
 
         Dim LstrWkDeschargeName As String = ""
         Dim LstrLogOpeStatName As String = ""
@@ -345,13 +345,13 @@ ErrorHandler:
             LctrSltStatCol = Drawing.Color.White
 
             Select Case LintOrStatus
-                Case 2  '正常終了
+                Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscSUCCESS  '正常終了
                     LctrSltStatCol = Drawing.Color.LightGray
 
-                Case 1  'エラー
+                Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscRESPONSE  '応答中
                     LctrSltStatCol = Drawing.Color.LightPink
 
-                Case 9  'システム中断
+                Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscERROR  'システム中断
                     LctrSltStatCol = Drawing.Color.LightYellow
 
                 Case Else 'case -, 0, 未処理
@@ -360,10 +360,10 @@ ErrorHandler:
             LstrWkDeschargeName = ""
 
             Select Case LintOrStatus
-                Case 2  '正常終了
+                Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscSUCCESS  '正常終了
                     LstrWkDeschargeName = LstrWkDeschargeName & " " & LstrOrResMsg
 
-                Case 9  'システム中断
+                Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscERROR  'システム中断
                     LstrWkDeschargeName = LstrWkDeschargeName & " " & LstrLogErrMsgText
 
             End Select
