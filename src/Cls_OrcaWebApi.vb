@@ -40,8 +40,8 @@ ErrorHandler:
 
 
         Select Case intTaskType
-            Case 51     '患者情報取得(1件)
-                LintRetApiRequestType = 1     '道療治実績連携(患者番号取得) 要求電文(type=01rv2)
+            Case enTASKTRAN_TYPE.ttORCA_PUSH_API_PATIENT_INFORMATION     '患者情報取得(1件)
+                LintRetApiRequestType = enORCA_API_REQUEST_TYPE.rqtGET_PATIENT_INFO     '道療治実績連携(患者番号取得) 要求電文(type=01rv2)
             Case Else
         End Select
 
@@ -65,7 +65,7 @@ ErrorHandler:
 
 
         Select Case intReqType
-            Case 1
+            Case enORCA_API_REQUEST_TYPE.rqtGET_PATIENT_INFO
                 LstrRetReqTypeApiUrl = "/api01rv2/patientgetv2"    '道療治実績連携(患者番号取得) 要求電文(type=01rv2)
             Case Else
         End Select

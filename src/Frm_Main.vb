@@ -162,18 +162,10 @@ catch_err_exception:
     ''' sees no error raised after that point.
     ''' </summary>
     Private Async Sub StartPusher()
-        Dim intOptOrcaType As Integer = 0
-        Dim strOptOrcaPushUrl As String = ""
-        Dim intOptReconnectInterval As Integer = 0
-
-        intOptOrcaType = udtOnshiLinkOption.intOrcaOperationType
-        strOptOrcaPushUrl = udtOnshiLinkOption.strOrcaPushUrl
-        intOptReconnectInterval = udtOnshiLinkOption.intOpReconnectIntervalSec
-
         With clsOrcaPushClient
-            .pmOpOrcaType = intOptOrcaType
-            .pmOpOrcaPushUrl = strOptOrcaPushUrl
-            .pmOpReconnectIntervalSec = intOptReconnectInterval
+            .pmOpOrcaType = udtOnshiLinkOption.intOrcaOperationType
+            .pmOpOrcaPushUrl = udtOnshiLinkOption.strOrcaPushUrl
+            .pmOpReconnectIntervalSec = udtOnshiLinkOption.intOpReconnectIntervalSec
             Await .StartAsync()
         End With
 

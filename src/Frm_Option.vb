@@ -64,16 +64,16 @@ ErrorHandler:
 
         ' Ids are added in ascending order so each row's index equals its id. Load and save both
         ' depend on this.
-        For intIdxL = 1 To 2 Step 1
+        For intIdxL = 1 To enORCA_OPERATION_TYPE.ootMAX_INDEX Step 1
 
             intWorkId = 0
             strWorkCaption = ""
             Select Case intIdxL
-                Case 1
-                    intWorkId = 1
+                Case enORCA_OPERATION_TYPE.ootWEB_ORCA_ONPRE
+                    intWorkId = enORCA_OPERATION_TYPE.ootWEB_ORCA_ONPRE
                     strWorkCaption = "webORCA（オンプレ）"
-                Case 2
-                    intWorkId = 2
+                Case enORCA_OPERATION_TYPE.ootWEB_ORCA_CLOUD
+                    intWorkId = enORCA_OPERATION_TYPE.ootWEB_ORCA_CLOUD
                     strWorkCaption = "webORCA（クラウド）"
             End Select
 
