@@ -36,7 +36,7 @@ PROC_ERR:
     On Error GoTo PROC_ERR
     Dim strKeyName As String
     Dim strValName As String
-    Dim strData As Object
+    Dim objData As Object
     Dim strTmp As String
 
     ' The path is under HKEY_CURRENT_USER, so each Windows user has separate settings.
@@ -46,9 +46,9 @@ PROC_ERR:
     strTmp = ""
     ' A missing value yields the default Nothing, which becomes "". Callers cannot tell an unset
     ' option from one stored as an empty string.
-    strData = My.Computer.Registry.GetValue(strKeyName, strValName, Nothing)
-    If IsNothing(strData) = False Then
-      strTmp = CStr(strData)
+    objData = My.Computer.Registry.GetValue(strKeyName, strValName, Nothing)
+    If IsNothing(objData) = False Then
+      strTmp = CStr(objData)
     Else
       strTmp = ""
     End If

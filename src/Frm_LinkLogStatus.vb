@@ -75,11 +75,11 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim intDeshH As Integer
-        Dim intDeshW As Integer
+        Dim intDeskH As Integer
+        Dim intDeskW As Integer
 
-        intDeshH = Screen.GetWorkingArea(Me).Height
-        intDeshW = Screen.GetWorkingArea(Me).Width
+        intDeskH = Screen.GetWorkingArea(Me).Height
+        intDeskW = Screen.GetWorkingArea(Me).Width
 
         Dim intFmH As Integer
         Dim intFmW As Integer
@@ -90,8 +90,8 @@ ErrorHandler:
         Dim intShowPointW As Integer
         Dim intShowPointH As Integer
 
-        intShowPointW = intDeshW - intFmW
-        intShowPointH = intDeshH - intFmH
+        intShowPointW = intDeskW - intFmW
+        intShowPointH = intDeskH - intFmH
 
         Me.SetDesktopLocation(intShowPointW, intShowPointH)
         Me.TopMost = True
@@ -232,13 +232,13 @@ ErrorHandler:
         Dim LstrPaName As String = ""
 
         Dim LctrSltStatCol As System.Drawing.Color = Drawing.Color.White
-        Dim LintLreList As Integer = 0
+        Dim LintAddListCnt As Integer = 0
 
         Dim LstrReNo As String = ""
 
         Dim LarrtpLogStatusData(cnLINK_LOGS_DATA_MAX_COUNT) As tpLOG_STATUS_DATA
 
-        Dim LstrWkDeschargeName As String = ""
+        Dim LstrWkMessage As String = ""
         Dim LstrLogOpeStatName As String = ""
 
         Dim LbolLoadFlag As Boolean = False
@@ -357,20 +357,20 @@ ErrorHandler:
                 Case Else 'case -, 0, 未処理
             End Select
 
-            LstrWkDeschargeName = ""
+            LstrWkMessage = ""
 
             Select Case LintOrStatus
                 Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscSUCCESS  '正常終了
-                    LstrWkDeschargeName = LstrWkDeschargeName & " " & LstrOrResMsg
+                    LstrWkMessage = LstrWkMessage & " " & LstrOrResMsg
 
                 Case enORCA_PUSHER_LINK_LOG_API_METHOD_STATUS_CODE.oscERROR  'システム中断
-                    LstrWkDeschargeName = LstrWkDeschargeName & " " & LstrLogErrMsgText
+                    LstrWkMessage = LstrWkMessage & " " & LstrLogErrMsgText
 
             End Select
 
             LstrLogOpeStatName = Format(LdatOrUpDt, "MM月dd日 HH:mm:ss")
 
-            LstrReNo = Int(LintLogDtNow + 1).ToString("0000")
+            LstrReNo = (LintLogDtNow + 1).ToString("0000")
 
             Dim arrLstWkListData() As String = {
                 LstrReNo,
@@ -378,7 +378,7 @@ ErrorHandler:
                 LstrOrStat,
                 LstrEveTy,
                 LstrPaNo,
-                LstrWkDeschargeName,
+                LstrWkMessage,
                 LstrLogOpeStatName}
 
             Dim WlstvLogStatus As ListViewItem = New ListViewItem(arrLstWkListData)
@@ -386,7 +386,7 @@ ErrorHandler:
             WlstvLogStatus.BackColor = LctrSltStatCol
             Lstv_LogStatus.Items.Add(WlstvLogStatus)
 
-            LintLreList = LintLreList + 1
+            LintAddListCnt = LintAddListCnt + 1
 
         Next
 

@@ -164,7 +164,7 @@ ErrorHandler:
 
                         ' Only the value 1 checks the box. Values like 2 or text leave it
                         ' unchecked.
-                        blnSetValue = CBool(IIf(CInt(strGetValue) = 1, True, False))
+                        blnSetValue = (CInt(strGetValue) = 1)
 
                     Else
                         blnSetValue = False
